@@ -59,7 +59,7 @@ Public Class DemoPrinter
     End Function
     ''' <summary>
     ''' This releases the native handle. The managed IntPtr still holds the old value
-    ''' afterwards.
+    ''' afterwards, so DemoPrinterDestroy sets it back to IntPtr.Zero.
     ''' </summary>
     <DllImport(DLLDIR, EntryPoint:="PrinterDestroy", CallingConvention:=CallingConvention.StdCall)>
     Private Shared Function PrinterDestroy(ByVal printer As IntPtr) As Integer
@@ -284,16 +284,15 @@ Public Class DemoPrinter
     ''' </summary>
     Function DemoFormatError(ByVal error_no As Integer) As String
         ' In VB, New Byte(512) declares an upper bound, so the array has 513 bytes. Only the
-        ' first 512 are offered to the SDK and decoded, so the last byte is never touched.
+        ' first 512 are offered to the SDK, so the last byte stays zero and always ends the text.
         Dim buf() As Byte = New Byte(512) {}
         ' The return value of FormatError is ignored. If the call fails, the result is
         ' whatever the SDK left in the buffer, which may be all zeros.
         FormatError(error_no, langid, buf, 0, 512)
         ' Encoding.Default is the system ANSI code page, which matches the Ansi marshaling
-        ' used for the SDK's strings. All 512 bytes are decoded, not just the message itself,
-        ' so unused zero bytes come back as trailing NUL characters. Trim them before
-        ' displaying or comparing the text.
-        Return System.Text.Encoding.Default.GetString(buf, 0, 512)
+        ' used for the SDK's strings. Only the bytes before the first NUL are decoded, so the
+        ' message comes back alone.
+        Return System.Text.Encoding.Default.GetString(buf, 0, Array.IndexOf(buf, CByte(0)))
     End Function
 
     ''' <summary>
@@ -311,8 +310,8 @@ Public Class DemoPrinter
     ''' that refuses to run without a handle.
     ''' </summary>
     Function DemoPortOpen(ByVal uri As String) As Integer
-        ' This guard only detects a handle that was never created. After DemoPrinterDestroy
-        ' the field still holds the old value, so the guard passes.
+        ' This guard detects a handle that was never created or was destroyed, since
+        ' DemoPrinterDestroy sets the field back to IntPtr.Zero.
         If (Not printer = IntPtr.Zero) Then
             result = PortOpen(printer, uri)
             Return result
@@ -324,10 +323,12 @@ Public Class DemoPrinter
 
     ''' <summary>
     ''' This passes the current handle to PrinterDestroy and returns the SDK code. The printer
-    ''' field is not reset to IntPtr.Zero.
+    ''' field is reset to IntPtr.Zero, so later calls get -6 instead of a freed handle.
     ''' </summary>
     Function DemoPrinterDestroy() As Integer
-        Return PrinterDestroy(printer)
+        Dim code As Integer = PrinterDestroy(printer)
+        printer = IntPtr.Zero
+        Return code
     End Function
 
 

@@ -52,7 +52,9 @@ Public Class PrinterListener
                 End Using
             Loop
         Catch ex As SocketException
-            ' Dispose stopped the listener.
+            ' Dispose stopped the listener while it waited.
+        Catch ex As InvalidOperationException
+            ' Dispose stopped the listener before it waited (ObjectDisposedException among them).
         End Try
     End Sub
 

@@ -126,7 +126,7 @@ int PortOpen(Printer *p, const char *portSetting)
         return E_INVALID_PARAMETER;
     memcpy(host, hostStart, colon - hostStart);
     host[colon - hostStart] = '\0';
-    if (p->fd >= 0) PortClose(p);
+    PortClose(p);
     struct addrinfo hints = {0}, *found;
     hints.ai_family = AF_UNSPEC;
     hints.ai_socktype = SOCK_STREAM;

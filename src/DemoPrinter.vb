@@ -19,8 +19,8 @@ Public Class DemoPrinter
     Public Const charSet As System.Runtime.InteropServices.CharSet = System.Runtime.InteropServices.CharSet.Ansi
     ''' <summary>
     ''' This is the native handle every wrapper passes to the SDK. It stays IntPtr.Zero until
-    ''' DemoPrinterCreator fills it through the ByRef parameter. Only DemoPortOpen checks it
-    ''' before use.
+    ''' DemoPrinterCreator fills it through the ByRef parameter. Only DemoPortOpen and
+    ''' DemoPrinterCreator check it before use.
     ''' </summary>
     Dim printer As IntPtr
     ''' <summary>
@@ -297,9 +297,10 @@ Public Class DemoPrinter
 
     ''' <summary>
     ''' This creates the native printer object for the given model name and stores its handle in
-    ''' the printer field. A second call overwrites the stored handle with the new one.
+    ''' the printer field. A second call destroys the stored handle before it creates the new one.
     ''' </summary>
     Function DemoPrinterCreator(ByVal name As String) As Integer
+        If (Not printer = IntPtr.Zero) Then DemoPrinterDestroy()
         ' The status code is kept in result as well as returned.
         result = PrinterCreator(printer, name)
         Return result

@@ -41,6 +41,11 @@ Public Class DemoPrinterTests
         Assert.Equal(-6, printer.DemoPortOpen("tcp://127.0.0.1:" & stand.Port))
         Assert.Equal(-6, printer.StartFormat())
         Assert.Equal(-6, printer.DemoPrinterDestroy())
+        ' Creating a handle again, to switch model, destroys the first one and so closes its port.
+        Open()
+        Assert.Equal(0, printer.DemoPrinterCreator("Demo-300"))
+        Assert.Equal("", stand.TakeConnection())
+        Assert.Equal(0, printer.DemoPrinterDestroy())
     End Sub
 
     <Fact>

@@ -34,7 +34,7 @@ Public Class DemoPrinterTests
     End Sub
 
     <Fact>
-    Public Sub Job1CreateAndDestroy()
+    Public Sub CreateAndDestroy()
         Assert.Equal(-1, printer.DemoPrinterCreator(""))
         Assert.Equal(0, printer.DemoPrinterCreator("Demo-200"))
         Assert.Equal(0, printer.DemoPrinterDestroy())
@@ -49,7 +49,7 @@ Public Class DemoPrinterTests
     End Sub
 
     <Fact>
-    Public Sub Job2OpenAndClosePort()
+    Public Sub OpenAndClosePort()
         Open()
         Assert.Equal(0, printer.DemoPortClose())
         Assert.Equal("", stand.TakeConnection())
@@ -60,13 +60,13 @@ Public Class DemoPrinterTests
     End Sub
 
     <Fact>
-    Public Sub Job3FormatError()
+    Public Sub FormatError()
         Assert.Equal("Invalid printer handle", printer.DemoFormatError(-6))
         Assert.Equal("Unknown error", printer.DemoFormatError(-5))
     End Sub
 
     <Fact>
-    Public Sub Job4FrameFormat()
+    Public Sub FrameFormat()
         Open()
         Assert.Equal(0, printer.StartFormat())
         Assert.Equal(0, printer.EndFormat())
@@ -74,7 +74,7 @@ Public Class DemoPrinterTests
     End Sub
 
     <Fact>
-    Public Sub Job14HostStatus()
+    Public Sub HostStatus()
         Open()
         Dim status(1023) As Byte
         Assert.Equal(0, printer.SetLabelLength(1218))
@@ -103,7 +103,7 @@ Public Class DemoPrinterTests
     End Sub
 
     <Fact>
-    Public Sub Job5PrintText()
+    Public Sub PrintText()
         Open()
         AssertSent("^FO10,20^ADN,30,40^FDHello^FS^FO10,60^CI28^A0R,20,10^FDWorld^FS",
                    printer.ScalableFontText(10, 20, "D"c, "N"c, 30, 40, "Hello"),
@@ -111,7 +111,7 @@ Public Class DemoPrinterTests
     End Sub
 
     <Fact>
-    Public Sub Job6LinearBarcodes()
+    Public Sub LinearBarcodes()
         Open()
         AssertSent("^FO1,2^BY3^B1N,D,40,Y,O^FD11^FS" & "^FO1,2^BY3^BIN,40,Y,O,D^FD25^FS" & "^FO1,2^BY3^B3N,D,40,Y,O^FD39^FS" &
                    "^FO1,2^BY3^B4N,40,Y,M^FD49^FS" & "^FO1,2^BY3^BAN,40,Y,O,D^FD93^FS" & "^FO1,2^BY3^BCN,40,Y,O,C,M^FD128^FS" &
@@ -139,7 +139,7 @@ Public Class DemoPrinterTests
     End Sub
 
     <Fact>
-    Public Sub Job7TwoDimensionalBarcodes()
+    Public Sub TwoDimensionalBarcodes()
         Open()
         AssertSent("^FO1,2^B0N,7,Y,20,M,3^FD123^FS^FO1,2^BY3^B7N,10,4,5,6,T^FD123^FS^FO1,2^BY3^BFN,10,4^FD123^FS" &
                    "^FO1,2^BQN,2,5^FDQA,123^FS^FO1,2^BXN,10,200,4,5,6,,1^FD123^FS",
@@ -151,7 +151,7 @@ Public Class DemoPrinterTests
     End Sub
 
     <Fact>
-    Public Sub Job8Graphics()
+    Public Sub Graphics()
         Open()
         AssertSent("^FO1,2^GB100,50,3,B,4^FS^FO1,2^GC60,3,B^FS^FO1,2^GD100,50,3,B,L^FS^FO1,2^GE100,50,3,B^FS" &
                    "^FO1,2^GSN,40,30^FDC^FS^FO1,2^XGR:LOGO.GRF,1,1^FS",
@@ -164,7 +164,7 @@ Public Class DemoPrinterTests
     End Sub
 
     <Fact>
-    Public Sub Job9ControlCharactersAndDefaultFont()
+    Public Sub ControlCharactersAndDefaultFont()
         Open()
         AssertSent("^CC##CT@#CD;#CFD;30;20@JR",
                    printer.SetChangeCaret("#"c),
@@ -175,7 +175,7 @@ Public Class DemoPrinterTests
     End Sub
 
     <Fact>
-    Public Sub Job10LabelLayout()
+    Public Sub LabelLayout()
         Open()
         AssertSent("^LH10,20^LL800^LRY^LS5^LT-10^POI^PMN^PW600",
                    printer.SetLabelHome(10, 20),
@@ -189,7 +189,7 @@ Public Class DemoPrinterTests
     End Sub
 
     <Fact>
-    Public Sub Job11PrintingMediaAndCommunication()
+    Public Sub PrintingMediaAndCommunication()
         Open()
         AssertSent("^MMT,N^MNY,12^MTD^PQ10,2,1,N^PR4,6,2~SD05~TA007^SC9600,8,E,1,X,N",
                    printer.SetPrintMode("T"c, "N"c),
@@ -203,13 +203,13 @@ Public Class DemoPrinterTests
     End Sub
 
     <Fact>
-    Public Sub Job12SerializedField()
+    Public Sub SerializedField()
         Open()
         AssertSent("^FO1,2^FD001^SFddd,1^FS", printer.SetSerializationField(1, 2, "ddd", "1", "001"))
     End Sub
 
     <Fact>
-    Public Sub Job13PrinterCommands()
+    Public Sub PrinterCommands()
         Open()
         AssertSent("~JC~JD~JR^PH~WC",
                    printer.SetMediaSensorCalibration(),
